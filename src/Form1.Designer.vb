@@ -172,6 +172,7 @@ Partial Class Form1
         Me.Label8.Name = "Label8"
         Me.Label8.Size = New System.Drawing.Size(30, 15)
         Me.Label8.TabIndex = 19
+        Me.Label8.UseCompatibleTextRendering = True
         Me.Label8.Text = "......."
         '
         'SaveFileDialog1

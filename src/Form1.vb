@@ -581,7 +581,7 @@ Public Class Form1
 
     Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
         If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-            PictureBox1.Image.Save(SaveFileDialog1.FileName)
+            PictureBox1.Image.Save(SaveFileDialog1.FileName, Imaging.ImageFormat.Bmp)
         End If
     End Sub
 

@@ -1,0 +1,139 @@
+Imports System.Drawing
+Imports Crude_video_downloader
+
+Public Class NetworkJobTests
+    Implements IDisposable
+
+    Private ReadOnly site As String = StandInSite()
+    Private ReadOnly config As String = Path.Combine(Application.StartupPath, "config.txt")
+
+    ''' <summary>Removes the temp.txt that fetching leaves beside the executable until the form closes.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        File.Delete(Path.Combine(Application.StartupPath, "temp.txt"))
+    End Sub
+
+    Private Shared Sub Fetch(ByVal form As Form1, ByVal address As String)
+        form.Show()
+        form.TextBox1.Text = address
+        form.Button1.PerformClick()
+        Assert.True(Pump(Function() form.ComboBox1.Enabled))
+    End Sub
+
+    <Fact>
+    Public Sub FetchFillsTitleDescriptionAndOneFormatPerStream()
+        Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
+            Fetch(form, "www.youtube.com/watch?v=clip")
+
+            Assert.Equal("http://www.youtube.com/watch?v=clip", form.TextBox1.Text)
+            Assert.Equal("Test clip", form.TextBox2.Text)
+            Assert.Equal("Served to the tests.", form.TextBox3.Text)
+            Assert.Equal({"Mp4  360p", "3gp  240p"}, form.ComboBox1.Items.Cast(Of String)())
+            Assert.Empty(boxes.Texts)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnAddressThatIsNoWatchPageIsRefused()
+        Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
+            form.Show()
+            form.TextBox1.Text = "http://example.com/video"
+            form.Button1.PerformClick()
+
+            Assert.Equal({"Invalid Url!"}, boxes.Texts)
+            Assert.Equal(Color.Pink, form.TextBox1.BackColor)
+            Assert.True(form.Button1.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CancelFetchingStopsBeforeThePageArrives()
+        Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
+            form.Show()
+            form.TextBox1.Text = "http://www.youtube.com/watch?v=clip"
+            form.Button1.PerformClick()
+            Dim underway As Date = Date.Now.AddSeconds(0.5)
+            Pump(Function() Date.Now > underway)
+            form.Button6.PerformClick()
+
+            Assert.True(Pump(Function() form.Button1.Enabled))
+            Assert.Empty(form.ComboBox1.Items)
+            Assert.Equal("", form.TextBox2.Text)
+            Assert.True(form.Button1.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DownloadWritesTheStreamToTheOutputFolderWithProgress()
+        Dim folder As String = Path.Combine(site, "downloads " & Guid.NewGuid().ToString("N"))
+        File.WriteAllText(config, folder)
+        Try
+            Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
+                Fetch(form, "http://www.youtube.com/watch?v=clip")
+                form.ComboBox1.SelectedIndex = 1
+                form.Button2.PerformClick()
+
+                Dim reached100 As Boolean = False
+                Assert.True(Pump(Function()
+                                     reached100 = reached100 OrElse form.Label5.Text.StartsWith("100% (")
+                                     Return form.Button2.Enabled
+                                 End Function))
+                Assert.True(reached100)
+                Assert.Equal({"download completed successfully!"}, boxes.Texts)
+                Dim saved As String = Directory.GetFiles(folder).Single()
+                Assert.Matches("Video_crude \d+\.3gp$", saved)
+                Assert.Equal(File.ReadAllBytes(Path.Combine(site, "clip", "small.3gp")), File.ReadAllBytes(saved))
+            End Using
+        Finally
+            File.Delete(config)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CancelDownloadDeletesThePartialFile()
+        Dim folder As String = Path.Combine(site, "downloads " & Guid.NewGuid().ToString("N"))
+        File.WriteAllText(config, folder)
+        Try
+            Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.Yes)
+                Fetch(form, "http://www.youtube.com/watch?v=clip")
+                form.Button2.PerformClick()
+                Assert.True(Pump(Function() form.ProgressBar1.Value > 0))
+                form.Button5.PerformClick()
+
+                Assert.True(Pump(Function() form.Button2.Enabled))
+                Assert.Equal("You are about to cancel the current download operation.Cancel download?", boxes.Texts.First())
+                Assert.Empty(Directory.GetFiles(folder))
+            End Using
+        Finally
+            File.Delete(config)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CopyLinkPutsTheStreamAddressOnTheClipboard()
+        Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
+            Fetch(form, "http://www.youtube.com/watch?v=clip")
+            form.Button8.PerformClick()
+
+            Assert.StartsWith("http://www.youtube.com/videoplayback?v=clip&file=medium.mp4&signature=", Clipboard.GetText())
+            Assert.EndsWith("&title=Test clip", Clipboard.GetText())
+            Assert.Equal({"Video download link was copied to clipboard!"}, boxes.Texts)
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("101", "Update available- V 9.9. Click here to download")>
+    <InlineData("100", "You have the latest version")>
+    <InlineData(Nothing, "You have the latest version")>
+    Public Sub UpdateCheckComparesTheServersNumberWith100(ByVal number As String, ByVal shown As String)
+        Dim versionFile As String = Path.Combine(site, "version.txt")
+        File.Delete(versionFile)
+        If number IsNot Nothing Then File.WriteAllLines(versionFile, {"Crude video downloader", number, "V 9.9", "http://update.example/get"})
+
+        Using about As New AboutBox1
+            about.Show()
+            Assert.True(Pump(Function() about.Label3.Text <> "Checking for update...."))
+            Assert.Equal(shown, about.Label3.Text)
+        End Using
+    End Sub
+
+End Class

@@ -99,7 +99,7 @@ Public Class NetworkJobTests
                 Assert.True(Pump(Function() form.ProgressBar1.Value > 0))
                 form.Button5.PerformClick()
 
-                Assert.True(Pump(Function() form.Button2.Enabled))
+                Assert.True(Pump(Function() form.Button2.Enabled AndAlso Not form.download_thread.IsAlive))
                 Assert.Equal("You are about to cancel the current download operation.Cancel download?", boxes.Texts.First())
                 Assert.Empty(Directory.GetFiles(folder))
             End Using

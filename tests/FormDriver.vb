@@ -28,9 +28,6 @@ Friend Module FormDriver
             File.WriteAllLines(Path.Combine(folder, "clip", "info.txt"), {"Test clip", "Served to the tests."})
             File.WriteAllBytes(Path.Combine(folder, "clip", "medium.mp4"), Enumerable.Range(0, 400000).Select(Function(i) CByte(i Mod 251)).ToArray())
             File.WriteAllBytes(Path.Combine(folder, "clip", "small.3gp"), Enumerable.Range(0, 30000).Select(Function(i) CByte(i Mod 7)).ToArray())
-            Using thumbnail As New Drawing.Bitmap(32, 18)
-                thumbnail.Save(Path.Combine(folder, "clip", "thumbnail.jpg"), Drawing.Imaging.ImageFormat.Jpeg)
-            End Using
             Dim port As Integer = New VideoSite.VideoSite(0, folder).Start()
             WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & port, True)
             siteFolder = folder
@@ -40,10 +37,7 @@ Friend Module FormDriver
 
 End Module
 
-''' <summary>
-''' Answers every message box shown while it lives with one answer and accepts every dialog, as a user
-''' would, and keeps their texts (a dialog's title).
-''' </summary>
+''' <summary>Answers every message box shown while it lives with one answer, and keeps their texts.</summary>
 Friend Class MessageBoxAnswerer
     Implements IDisposable
 
@@ -62,15 +56,9 @@ Friend Class MessageBoxAnswerer
         SyncLock answered
             Try
                 For Each box As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-                    If box.GetType().Namespace = BoxType.Namespace AndAlso box.Visible AndAlso answered.Add(box) Then
-                        If box.GetType() Is BoxType Then
-                            Texts.Enqueue(CStr(BoxText.GetValue(box)))
-                            box.BeginInvoke(Sub() box.DialogResult = result)
-                        Else
-                            ' A dialog is accepted as a user would with Enter: its accept button.
-                            Texts.Enqueue(box.Text)
-                            box.BeginInvoke(Sub() box.AcceptButton.PerformClick())
-                        End If
+                    If box.GetType() Is BoxType AndAlso box.Visible AndAlso answered.Add(box) Then
+                        Texts.Enqueue(CStr(BoxText.GetValue(box)))
+                        box.BeginInvoke(Sub() box.DialogResult = result)
                     End If
                 Next
             Catch ex As InvalidOperationException

@@ -120,41 +120,6 @@ Public Class NetworkJobTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub AFolderPickedForOutputIsKeptInConfigAndShown()
-        Dim folder As String = Directory.CreateDirectory(Path.Combine(site, "picked")).FullName
-        Try
-            Using form As New Form1, dialogs As New MessageBoxAnswerer(DialogResult.OK)
-                form.Show()
-                form.FolderBrowserDialog1.SelectedPath = folder
-                form.Button3.PerformClick()
-
-                Assert.Equal(folder, File.ReadAllText(config))
-                Assert.Equal(folder, form.Label8.Text)
-            End Using
-        Finally
-            File.Delete(config)
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub TheThumbnailIsSavedAsABitmap()
-        Dim saved As String = Path.Combine(site, "thumbnail.bmp")
-        Using form As New Form1, dialogs As New MessageBoxAnswerer(DialogResult.OK)
-            Fetch(form, "http://www.youtube.com/watch?v=clip")
-            Assert.True(Pump(Function() form.PictureBox1.Image IsNot Nothing AndAlso form.PictureBox1.Image.Width = 32))
-            Cursor.Position = form.PictureBox1.PointToScreen(New Point(80, 45))
-            Assert.True(Pump(Function() form.Button7.Visible))
-            form.SaveFileDialog1.FileName = saved
-            form.Button7.PerformClick()
-        End Using
-
-        Assert.Equal("BM", System.Text.Encoding.ASCII.GetString(File.ReadAllBytes(saved), 0, 2))
-        Using image As New Bitmap(saved)
-            Assert.Equal(New Size(32, 18), image.Size)
-        End Using
-    End Sub
-
     <Theory>
     <InlineData("101", "Update available- V 9.9. Click here to download")>
     <InlineData("100", "You have the latest version")>

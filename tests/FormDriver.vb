@@ -1,12 +1,13 @@
 Imports System.Net
 Imports System.Reflection
+Imports Crude_video_downloader
 
 ''' <summary>Drives the program's forms from a test as a user would.</summary>
 Friend Module FormDriver
 
-    ''' <summary>Handles the forms' messages until the condition holds, for at most 20 seconds.</summary>
-    Friend Function Pump(ByVal condition As Func(Of Boolean)) As Boolean
-        Dim deadline As Date = Date.Now.AddSeconds(20)
+    ''' <summary>Handles the forms' messages until the condition holds, for at most 20 seconds unless told.</summary>
+    Friend Function Pump(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Double = 20) As Boolean
+        Dim deadline As Date = Date.Now.AddSeconds(seconds)
         Do Until condition()
             If Date.Now > deadline Then Return False
             Application.DoEvents()
@@ -15,11 +16,39 @@ Friend Module FormDriver
         Return True
     End Function
 
+    Friend Sub Fetch(ByVal form As Form1, ByVal address As String)
+        form.Show()
+        form.TextBox1.Text = address
+        form.Button1.PerformClick()
+        Assert.True(Pump(Function() form.ComboBox1.Enabled))
+    End Sub
+
+    ''' <summary>Clicks a control that, like a label, has no PerformClick.</summary>
+    Friend Sub Click(ByVal control As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Points BROWSER, to which xdg-open hands addresses and folders here, at a recorder that writes
+    ''' the one it is asked to open into a new file, and returns that file's path.
+    ''' </summary>
+    Friend Function RecordingBrowser() As String
+        Dim record As String = Path.Combine(StandInSite(), "opened-" & Guid.NewGuid().ToString("N"))
+        File.WriteAllText(record & ".sh", "printf '%s' ""$1"" > " & record & ".part && mv " & record & ".part " & record & vbLf)
+        Environment.SetEnvironmentVariable("BROWSER", "sh " & record & ".sh")
+        Return record
+    End Function
+
+    ''' <summary>What the recording browser was asked to open within the given seconds, or Nothing.</summary>
+    Friend Function Opened(ByVal record As String, Optional ByVal seconds As Double = 20) As String
+        Return If(Pump(Function() File.Exists(record), seconds), File.ReadAllText(record), Nothing)
+    End Function
+
     Private siteFolder As String
 
     ''' <summary>
     ''' The folder that the stand-in site (stubs/VideoSite) serves to every request of this process,
-    ''' started on first use with one video, "clip", in two formats.
+    ''' started on first use with one video, "clip", in two formats with a thumbnail.
     ''' </summary>
     Friend Function StandInSite() As String
         If siteFolder Is Nothing Then
@@ -28,6 +57,9 @@ Friend Module FormDriver
             File.WriteAllLines(Path.Combine(folder, "clip", "info.txt"), {"Test clip", "Served to the tests."})
             File.WriteAllBytes(Path.Combine(folder, "clip", "medium.mp4"), Enumerable.Range(0, 400000).Select(Function(i) CByte(i Mod 251)).ToArray())
             File.WriteAllBytes(Path.Combine(folder, "clip", "small.3gp"), Enumerable.Range(0, 30000).Select(Function(i) CByte(i Mod 7)).ToArray())
+            Using thumbnail As New Drawing.Bitmap(32, 18)
+                thumbnail.Save(Path.Combine(folder, "clip", "thumbnail.jpg"), Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
             Dim port As Integer = New VideoSite.VideoSite(0, folder).Start()
             WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & port, True)
             siteFolder = folder
@@ -65,6 +97,40 @@ Friend Class MessageBoxAnswerer
                 ' The list of open forms changed while it was read; the next tick reads it again.
             End Try
         End SyncLock
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        watcher.Dispose()
+    End Sub
+
+End Class
+
+''' <summary>
+''' Answers one of the program's file or folder dialogs once it shows, through its own controls: the
+''' answer gets each of them by the name of the dialog's field that holds it.
+''' </summary>
+Friend Class DialogAnswerer
+    Implements IDisposable
+
+    Private ReadOnly watcher As Threading.Timer
+    Private answered As Boolean
+
+    Public Sub New(ByVal dialog As CommonDialog, ByVal answer As Action(Of Func(Of String, Object)))
+        Dim control As Func(Of String, Object) =
+            Function(name)
+                Dim type As Type = dialog.GetType()
+                Do While type.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic) Is Nothing
+                    type = type.BaseType
+                Loop
+                Return type.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dialog)
+            End Function
+        Dim window As Form = control("form")
+        watcher = New Threading.Timer(Sub()
+                                          If window.Visible AndAlso Not answered Then
+                                              answered = True
+                                              window.BeginInvoke(Sub() answer(control))
+                                          End If
+                                      End Sub, Nothing, 100, 100)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -12,13 +12,6 @@ Public Class NetworkJobTests
         File.Delete(Path.Combine(Application.StartupPath, "temp.txt"))
     End Sub
 
-    Private Shared Sub Fetch(ByVal form As Form1, ByVal address As String)
-        form.Show()
-        form.TextBox1.Text = address
-        form.Button1.PerformClick()
-        Assert.True(Pump(Function() form.ComboBox1.Enabled))
-    End Sub
-
     <Fact>
     Public Sub FetchFillsTitleDescriptionAndOneFormatPerStream()
         Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)

@@ -23,10 +23,10 @@ Public Class httreq
             End Using
 
             'Write page_source to file
-            Dim sw As New IO.StreamWriter(tmp_path, False)
-            ' The file is overwritten on each call, so only the latest page is kept.
-            sw.Write(page_source)
-            sw.Close()
+            Using sw As New IO.StreamWriter(tmp_path, False)
+                ' The file is overwritten on each call, so only the latest page is kept.
+                sw.Write(page_source)
+            End Using
 
             ' Release resources of response object.
             MyHttpWebRequest2.Abort()

@@ -61,9 +61,8 @@ Public Class processurl_v2
 
 
     ''' <summary>
-    ''' R_code must not be Nothing, since the first length check runs before the error handler is
-    ''' set. The loop ends through FLAG when no marker remains (InStr with start 0 throws) or on a
-    ''' 22nd entry.
+    ''' R_code Nothing (no block found) gives no entries. The loop ends through FLAG when no marker
+    ''' remains (InStr with start 0 throws) or on a 22nd entry.
     ''' </summary>
     Private Function base_url(ByVal R_code As String) As String()
 
@@ -75,7 +74,7 @@ Public Class processurl_v2
         Dim h As Integer = 0
 
         'Fetch relevant urls
-        While g < R_code.Length()
+        While g < Len(R_code)
             On Error GoTo FLAG
             Dim ustrt As Integer = InStr(g, R_code, url_st, CompareMethod.Binary)
             Dim ustp As Integer = InStr(ustrt, R_code, url_sp, CompareMethod.Binary)
@@ -569,9 +568,8 @@ last:
                     vid_type(xy) = "Flv"
                     GoTo flg
                 End If
-                ' Types containing "mp4" are labelled Mp4 here even when they also contain "3gp";
-                ' unmatched types get "".
-                If vid_type(xy).Contains("mp4") Then
+                ' A type with both "mp4" and "3gp" must reach the 3gp test; unmatched types get "".
+                If vid_type(xy).Contains("mp4") And Not vid_type(xy).Contains("3gp") Then
                     vid_type(xy) = "Mp4"
                     GoTo flg
                 End If

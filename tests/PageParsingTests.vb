@@ -44,10 +44,11 @@ Public Class PageParsingTests
     End Sub
 
     <Fact>
-    Public Sub ComboFillerGivesBlankLabelsWithoutPlayerBlock()
-        Dim labels As String() = New processurl_v2().combo_filler(SavedPage("<html>no player here</html>"))
+    Public Sub WithoutPlayerBlockThereAreNoLinksAndBlankLabels()
+        Dim noPlayer As String = SavedPage("<html>no player here</html>")
 
-        Assert.Equal(Enumerable.Repeat("  ", 21), labels)
+        Assert.Equal(New String(20) {}, New processurl_v2().full_url(noPlayer, "Clip"))
+        Assert.Equal(Enumerable.Repeat("  ", 21), New processurl_v2().combo_filler(noPlayer))
     End Sub
 
     <Fact>
@@ -60,7 +61,7 @@ Public Class PageParsingTests
             Dim urls As String() = New urlProcess().rel_videourl()
             Assert.Equal("http://v.example/videoplayback?id=1&list=a%2Cb&signature=AAA111&title=", urls(0))
             Assert.Null(urls(4))
-            Assert.Equal({"Webm  hd720", "Flv  large", "Mp4  medium", "Mp4  small", "  tiny", "  "}, New urlProcess().video_t_q().Take(6))
+            Assert.Equal({"Webm  hd720", "Flv  large", "Mp4  medium", "3gp  small", "  tiny", "  "}, New urlProcess().video_t_q().Take(6))
         Finally
             File.Delete(tempTxt)
         End Try

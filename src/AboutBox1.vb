@@ -43,8 +43,7 @@ Public NotInheritable Class AboutBox1
     Private Sub change_label(ByVal res As Boolean)
         Try
             If res = True Then
-                ' A missing or non-numeric line makes Parse throw, and the label keeps its
-                ' "Checking" text.
+                ' A missing or non-numeric line makes Parse throw, and the check is shown as failed.
                 If Integer.Parse(upinfo(1)) > 100 Then
                     Label3.Text = "Update available- " + upinfo(2) + ". Click here to download"
                     Label3.Enabled = True
@@ -56,10 +55,11 @@ Public NotInheritable Class AboutBox1
                 End If
             Else
                 PictureBox2.Visible = False
-                Label3.Text = "You have the latest version"
+                Label3.Text = "Connection error. Try again"
             End If
         Catch ex As Exception
-
+            PictureBox2.Visible = False
+            Label3.Text = "Connection error. Try again"
         End Try
     End Sub
 
@@ -89,7 +89,11 @@ Public NotInheritable Class AboutBox1
             Invoke(invoker, True)
 
         Catch ex As Exception
-            Invoke(invoker, False)
+            ' Closing the box aborts this thread, and Invoke on the closed box throws.
+            Try
+                Invoke(invoker, False)
+            Catch
+            End Try
         End Try
         Try
             MyWebResponse.Close()

@@ -92,7 +92,8 @@ Public Class Form1
 
                 Me.Invoke(updates)
             Catch ex As Exception
-
+                MsgBox("Fetching video info failed/cancelled by user!", MsgBoxStyle.Exclamation)
+                Me.Invoke(reset_upd)
             End Try
         ElseIf page_result = "ERROR" Then
             MsgBox("Fetching video info failed/cancelled by user!", MsgBoxStyle.Exclamation)
@@ -126,7 +127,9 @@ Public Class Form1
             ' close.
             wr = New StreamWriter(savePath, False)
 
-            wr.Write(webresult)
+            Using wr
+                wr.Write(webresult)
+            End Using
 
             pagehttreq.Abort()
             pagehttres.Close()
@@ -180,7 +183,7 @@ Public Class Form1
             If TextBox1.Text.StartsWith("www") Then
                 TextBox1.Text = "http://" + TextBox1.Text
                 Return True
-            ElseIf TextBox1.Text.StartsWith("http://") Then
+            ElseIf TextBox1.Text.StartsWith("http://") Or TextBox1.Text.StartsWith("https://") Then
                 Return True
             Else
                 MsgBox("Invalid Url", MsgBoxStyle.Exclamation, "Check url")
@@ -308,13 +311,22 @@ Public Class Form1
 
             filesize = dwnresponse.ContentLength
         Catch ex As Exception
+            MsgBox("The download could not be started. Try again later", MsgBoxStyle.Exclamation, "Download error")
+            Me.Invoke(dwn_comp)
             Exit Sub
         End Try
 
         Dim down_update As New changedownloadinfo(AddressOf down_progress)
 
         ' Append mode: the random name is what keeps this from adding to an existing file.
-        streamwr = New FileStream(saveas, FileMode.Append)
+        Try
+            streamwr = New FileStream(saveas, FileMode.Append)
+        Catch ex As Exception
+            dwnresponse.Close()
+            MsgBox("The video can't be saved to " + saveas, MsgBoxStyle.Exclamation, "Download error")
+            Me.Invoke(dwn_comp)
+            Exit Sub
+        End Try
 
         Do
 
@@ -329,10 +341,10 @@ Public Class Form1
 
                 totalread += read
 
-                ' e.g. 2,097,152 of 8,388,608 bytes gives 25.
+                ' e.g. 2,097,152 of 8,388,608 bytes gives 25; without a declared size (-1) it stays 0.
                 perflt = (totalread / filesize) * 100
 
-                perint = CInt(perflt)
+                If filesize > 0 Then perint = CInt(perflt)
 
             Catch ex As Exception
 
@@ -388,11 +400,10 @@ Public Class Form1
         End Try
 
         Me.Text = "Crude video downloader-" + per + "% complete"
-        strreadsize = dreadsize.ToString
-        strtotsize = dtotsize.ToString
-        ' Both sizes are cut to the total's digits before the point plus one decimal; e.g. total
-        ' "12.345" keeps 4 characters, "12.3".
-        Label5.Text = per + "% (" + Mid(strreadsize, 1, (strtotsize.IndexOf(".") + 2)) + " MB) of " + Mid(strtotsize, 1, (strtotsize.IndexOf(".") + 2)) + " MB"
+        ' Both sizes are shown with one decimal; e.g. 12.345 gives "12.3".
+        strreadsize = dreadsize.ToString("F1")
+        strtotsize = dtotsize.ToString("F1")
+        Label5.Text = per + "% (" + strreadsize + " MB) of " + strtotsize + " MB"
 
     End Sub
 

@@ -1,4 +1,6 @@
 Imports System.Drawing
+Imports System.Net
+Imports System.Net.Sockets
 Imports Crude_video_downloader
 
 Public Class NetworkJobTests
@@ -35,6 +37,35 @@ Public Class NetworkJobTests
             Assert.Equal({"Invalid Url!"}, boxes.Texts)
             Assert.Equal(Color.Pink, form.TextBox1.BackColor)
             Assert.True(form.Button1.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASecureWatchPageAddressIsAccepted()
+        Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
+            form.Show()
+            form.TextBox1.Text = "https://www.youtube.com/watch?v=clip"
+            form.Button1.PerformClick()
+
+            Assert.False(form.Button1.Enabled)
+            Assert.True(Pump(Function() form.Button1.Enabled))
+            Assert.DoesNotContain("Invalid Url", boxes.Texts)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FetchOfAVideoWithoutFormatsSaysItFailedAndResets()
+        Directory.CreateDirectory(Path.Combine(site, "noformats"))
+        File.WriteAllLines(Path.Combine(site, "noformats", "info.txt"), {"No formats", "Unavailable."})
+        Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
+            form.Show()
+            form.TextBox1.Text = "www.youtube.com/watch?v=noformats"
+            form.Button1.PerformClick()
+
+            Assert.True(Pump(Function() boxes.Texts.Any() AndAlso Not form.ComboBox1.Enabled))
+            Assert.Equal({"Fetching video info failed/cancelled by user!"}, boxes.Texts)
+            Assert.True(form.Button1.Enabled)
+            Assert.False(form.Button6.Enabled)
         End Using
     End Sub
 
@@ -82,6 +113,54 @@ Public Class NetworkJobTests
     End Sub
 
     <Fact>
+    Public Sub DownloadWithoutDeclaredSizeCompletes()
+        Dim folder As String = Path.Combine(site, "downloads " & Guid.NewGuid().ToString("N"))
+        File.WriteAllText(config, folder)
+        Dim video As Byte() = File.ReadAllBytes(Path.Combine(site, "clip", "small.3gp"))
+        Dim standIn As IWebProxy = WebRequest.DefaultWebProxy
+        Try
+            Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
+                Fetch(form, "http://www.youtube.com/watch?v=clip")
+                WebRequest.DefaultWebProxy = ProxyAnsweringWithoutLength(video)
+                form.ComboBox1.SelectedIndex = 1
+                form.Button2.PerformClick()
+
+                Assert.True(Pump(Function() form.Button2.Enabled))
+                Assert.Equal({"download completed successfully!"}, boxes.Texts)
+                Assert.Equal(video, File.ReadAllBytes(Directory.GetFiles(folder).Single()))
+            End Using
+        Finally
+            File.Delete(config)
+            WebRequest.DefaultWebProxy = standIn
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DownloadThatCannotStartOrBeSavedSaysSoAndResets()
+        Directory.CreateDirectory(Path.Combine(site, "gone"))
+        File.WriteAllLines(Path.Combine(site, "gone", "info.txt"), {"Gone", "Its stream expires."})
+        File.WriteAllBytes(Path.Combine(site, "gone", "small.3gp"), {1, 2, 3})
+        ' /proc exists but takes no new file, even from root.
+        File.WriteAllText(config, "/proc")
+        Try
+            Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
+                Fetch(form, "http://www.youtube.com/watch?v=gone")
+                form.Button2.PerformClick()
+                Assert.True(Pump(Function() form.Button2.Enabled))
+                Assert.StartsWith("The video can't be saved to /proc\Video_crude ", boxes.Texts.Single())
+
+                File.Delete(Path.Combine(site, "gone", "small.3gp"))
+                form.Button2.PerformClick()
+                Assert.True(Pump(Function() form.Button2.Enabled))
+                Assert.Equal("The download could not be started. Try again later", boxes.Texts.Last())
+                Assert.False(form.Button5.Enabled)
+            End Using
+        Finally
+            File.Delete(config)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CancelDownloadDeletesThePartialFile()
         Dim folder As String = Path.Combine(site, "downloads " & Guid.NewGuid().ToString("N"))
         File.WriteAllText(config, folder)
@@ -113,10 +192,28 @@ Public Class NetworkJobTests
         End Using
     End Sub
 
+    ''' <summary>A proxy that answers one request with the body and no Content-Length, then closes.</summary>
+    Private Shared Function ProxyAnsweringWithoutLength(ByVal body As Byte()) As WebProxy
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Task.Run(Sub()
+                     Using client As TcpClient = listener.AcceptTcpClient(), stream As NetworkStream = client.GetStream()
+                         Dim reader As New StreamReader(stream)
+                         Do While reader.ReadLine() <> ""
+                         Loop
+                         Dim head As Byte() = System.Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
+                         stream.Write(head, 0, head.Length)
+                         stream.Write(body, 0, body.Length)
+                     End Using
+                     listener.Stop()
+                 End Sub)
+        Return New WebProxy("http://127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port, True)
+    End Function
+
     <Theory>
     <InlineData("101", "Update available- V 9.9. Click here to download")>
     <InlineData("100", "You have the latest version")>
-    <InlineData(Nothing, "You have the latest version")>
+    <InlineData(Nothing, "Connection error. Try again")>
     Public Sub UpdateCheckComparesTheServersNumberWith100(ByVal number As String, ByVal shown As String)
         Dim versionFile As String = Path.Combine(site, "version.txt")
         File.Delete(versionFile)

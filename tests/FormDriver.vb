@@ -53,8 +53,7 @@ Friend Module FormDriver
     Friend Function StandInSite() As String
         If siteFolder Is Nothing Then
             Dim folder As String = Path.Combine(Path.GetTempPath(), "crude-site-" & Guid.NewGuid().ToString("N"))
-            Directory.CreateDirectory(Path.Combine(folder, "clip"))
-            File.WriteAllLines(Path.Combine(folder, "clip", "info.txt"), {"Test clip", "Served to the tests."})
+            AddVideo(folder, "clip", "Test clip", "Served to the tests.")
             File.WriteAllBytes(Path.Combine(folder, "clip", "medium.mp4"), Enumerable.Range(0, 400000).Select(Function(i) CByte(i Mod 251)).ToArray())
             File.WriteAllBytes(Path.Combine(folder, "clip", "small.3gp"), Enumerable.Range(0, 30000).Select(Function(i) CByte(i Mod 7)).ToArray())
             Using thumbnail As New Drawing.Bitmap(32, 18)
@@ -65,6 +64,16 @@ Friend Module FormDriver
             siteFolder = folder
         End If
         Return siteFolder
+    End Function
+
+    ''' <summary>
+    ''' Adds a video with no streams yet to a site folder, its info.txt holding title and description,
+    ''' and returns the video's folder.
+    ''' </summary>
+    Friend Function AddVideo(ByVal site As String, ByVal id As String, ByVal title As String, ByVal description As String) As String
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(site, id)).FullName
+        File.WriteAllLines(Path.Combine(folder, "info.txt"), {title, description})
+        Return folder
     End Function
 
 End Module

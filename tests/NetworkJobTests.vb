@@ -55,8 +55,7 @@ Public Class NetworkJobTests
 
     <Fact>
     Public Sub FetchOfAVideoWithoutFormatsSaysItFailedAndResets()
-        Directory.CreateDirectory(Path.Combine(site, "noformats"))
-        File.WriteAllLines(Path.Combine(site, "noformats", "info.txt"), {"No formats", "Unavailable."})
+        AddVideo(site, "noformats", "No formats", "Unavailable.")
         Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
             form.Show()
             form.TextBox1.Text = "www.youtube.com/watch?v=noformats"
@@ -137,9 +136,8 @@ Public Class NetworkJobTests
 
     <Fact>
     Public Sub DownloadThatCannotStartOrBeSavedSaysSoAndResets()
-        Directory.CreateDirectory(Path.Combine(site, "gone"))
-        File.WriteAllLines(Path.Combine(site, "gone", "info.txt"), {"Gone", "Its stream expires."})
-        File.WriteAllBytes(Path.Combine(site, "gone", "small.3gp"), {1, 2, 3})
+        Dim gone As String = AddVideo(site, "gone", "Gone", "Its stream expires.")
+        File.WriteAllBytes(Path.Combine(gone, "small.3gp"), {1, 2, 3})
         ' /proc exists but takes no new file, even from root.
         File.WriteAllText(config, "/proc")
         Try
@@ -149,7 +147,7 @@ Public Class NetworkJobTests
                 Assert.True(Pump(Function() form.Button2.Enabled))
                 Assert.StartsWith("The video can't be saved to /proc\Video_crude ", boxes.Texts.Single())
 
-                File.Delete(Path.Combine(site, "gone", "small.3gp"))
+                File.Delete(Path.Combine(gone, "small.3gp"))
                 form.Button2.PerformClick()
                 Assert.True(Pump(Function() form.Button2.Enabled))
                 Assert.Equal("The download could not be started. Try again later", boxes.Texts.Last())

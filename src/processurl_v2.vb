@@ -50,8 +50,7 @@ Public Class processurl_v2
         Try
             Dim sCodestart As Integer = InStr(1, r_code, "yt.playerConfig", CompareMethod.Binary)
             Dim sCodeend As Integer = InStr(sCodestart, r_code, "});", CompareMethod.Binary)
-            Dim flag As String = Mid(r_code, sCodestart, sCodeend - sCodestart)
-            Return flag
+            Return Mid(r_code, sCodestart, sCodeend - sCodestart)
         Catch ex As Exception
             Return Nothing
         End Try
@@ -70,20 +69,20 @@ Public Class processurl_v2
         ReDim url_part(20)
         Dim baseurl As String()
         ReDim baseurl(20)
-        Dim g As Integer = 1
-        Dim h As Integer = 0
+        Dim start As Integer = 1
+        Dim ctr As Integer = 0
 
         'Fetch relevant urls
-        While g < Len(R_code)
+        While start < Len(R_code)
             On Error GoTo FLAG
-            Dim ustrt As Integer = InStr(g, R_code, url_st, CompareMethod.Binary)
+            Dim ustrt As Integer = InStr(start, R_code, url_st, CompareMethod.Binary)
             Dim ustp As Integer = InStr(ustrt, R_code, url_sp, CompareMethod.Binary)
-            g = ustp
+            start = ustp
             ' For "u0026url=abc\", ustrt is 1 and ustp is 13, so Mid takes 3 characters from
             ' position 10: "abc".
-            url_part(h) = Mid(R_code, ustrt + URC, ustp - ustrt - URC)
-            baseurl(h) = parse(url_part(h))
-            h = h + 1
+            url_part(ctr) = Mid(R_code, ustrt + URC, ustp - ustrt - URC)
+            baseurl(ctr) = parse(url_part(ctr))
+            ctr = ctr + 1
         End While
 FLAG:
         base_url = baseurl
@@ -213,11 +212,11 @@ flg:
     End Function
 
     Private Function video_quality(ByVal R_block As String) As String()
-        Dim start, vqualiSt, vqualisp, ctr, vtCtr As Integer
+        Dim start, vqualiSt, vqualisp, ctr, vqCtr As Integer
         Dim vq(20) As String
         ctr = 0
         start = 1
-        vtCtr = 0
+        vqCtr = 0
         Try
             While ctr < 21
                 vqualiSt = InStr(start, R_block, vqu_st, CompareMethod.Binary)
@@ -233,31 +232,30 @@ flg:
 
         End Try
 
-        While vtCtr < 21
+        While vqCtr < 21
             Try
                 ' "hd" values are kept as read; the other sizes map to a height label.
-                If vq(vtCtr).Contains("hd") Then
-                    vq(vtCtr) = vq(vtCtr)
+                If vq(vqCtr).Contains("hd") Then
                     GoTo flg
                 End If
-                If vq(vtCtr).Contains("large") Then
-                    vq(vtCtr) = "480p"
+                If vq(vqCtr).Contains("large") Then
+                    vq(vqCtr) = "480p"
                     GoTo flg
                 End If
-                If vq(vtCtr).Contains("medium") Then
-                    vq(vtCtr) = "360p"
+                If vq(vqCtr).Contains("medium") Then
+                    vq(vqCtr) = "360p"
                     GoTo flg
                 End If
-                If vq(vtCtr).Contains("small") Then
-                    vq(vtCtr) = "240p"
+                If vq(vqCtr).Contains("small") Then
+                    vq(vqCtr) = "240p"
                     GoTo flg
                 End If
-                vq(vtCtr) = "Unknown"
+                vq(vqCtr) = "Unknown"
             Catch ex As Exception
                 Exit While
             End Try
 flg:
-            vtCtr = vtCtr + 1
+            vqCtr = vqCtr + 1
             Application.DoEvents()
         End While
 
@@ -276,8 +274,8 @@ flg:
         Dim v_full(20) As String
         Dim ctr As Integer
         Dim r_block As String
-        Dim base_(20) As String
-        Dim sgns(20) As String
+        Dim base_ As String()
+        Dim sgns As String()
 
         ctr = 0
 
@@ -318,12 +316,10 @@ flg:
 
 
         'Video Type
-        Dim vtype(20) As String
-        vtype = video_type(R_block)
+        Dim vtype As String() = video_type(R_block)
 
         'Video quality
-        Dim vquality(20) As String
-        vquality = video_quality(R_block)
+        Dim vquality As String() = video_quality(R_block)
 
         While i < 21
             combo_strings(i) = vtype(i) & "  " & vquality(i)
@@ -408,8 +404,7 @@ Public Class urlProcess
         Try
             Dim sCodestart As Integer = InStr(1, r_code, "yt.playerConfig", CompareMethod.Binary)
             Dim sCodeend As Integer = InStr(sCodestart, r_code, "});", CompareMethod.Binary)
-            Dim flag As String = Mid(r_code, sCodestart, sCodeend - sCodestart)
-            Return flag
+            Return Mid(r_code, sCodestart, sCodeend - sCodestart)
         Catch ex As Exception
             Return Nothing
         End Try
@@ -424,27 +419,27 @@ Public Class urlProcess
         If IsNothing(R_block) Then
             Return Nothing 'Failed to open file.....skipping entire block
         End If
-        Dim ptr(20) As String
-        Dim z, x As Integer
-        Dim stpstr_s, stpstr_p As Integer
-        z = 1
-        x = 0
-        While z < R_block.Length()
+        Dim parts(20) As String
+        Dim start, ctr As Integer
+        Dim sstr_pos, stpstr_pos As Integer
+        start = 1
+        ctr = 0
+        While start < R_block.Length()
             ' Ends through the handler at the first missing marker or a 22nd match; unfilled slots
             ' stay Nothing.
             On Error GoTo last
 
-            stpstr_s = InStr(z, R_block, sstr, CompareMethod.Binary)
-            stpstr_p = InStr(stpstr_s, R_block, stpstr, CompareMethod.Binary)
-            z = stpstr_p
+            sstr_pos = InStr(start, R_block, sstr, CompareMethod.Binary)
+            stpstr_pos = InStr(sstr_pos, R_block, stpstr, CompareMethod.Binary)
+            start = stpstr_pos
 
-            ptr(x) = Mid(R_block, stpstr_s + ccnt, stpstr_p - stpstr_s - ccnt)
-            x = x + 1
+            parts(ctr) = Mid(R_block, sstr_pos + ccnt, stpstr_pos - sstr_pos - ccnt)
+            ctr = ctr + 1
             Application.DoEvents()
         End While
 last:
 
-        Return ptr
+        Return parts
 
     End Function
 
@@ -489,24 +484,24 @@ last:
             Return Nothing 'Failed to open file.....skipping entire block
         End If
 
-        Const Y As Integer = 20
-        Dim l_url(Y) As String
-        Dim vid_url(Y) As String
+        Const LAST_SLOT As Integer = 20
+        Dim l_url(LAST_SLOT) As String
+        Dim vid_url(LAST_SLOT) As String
 
-        Dim sig_(Y) As String
+        Dim sig_ As String()
 
-        Dim ty(Y) As String
+        Dim raw_url As String()
 
         'Begin Filter by sig u0026sig=
 
         Dim w As Integer = 0
         Dim q As Integer = 0
         Dim j As Integer = 0
-        ty = get_part(url_st, url_sp, URC)
+        raw_url = get_part(url_st, url_sp, URC)
 
 
-        For Each r As String In ty
-            l_url(w) = parse_link(ty(w))
+        For Each r As String In raw_url
+            l_url(w) = parse_link(raw_url(w))
             w = w + 1
         Next
 
@@ -522,7 +517,7 @@ last:
             End Try
         Next
 
-        For Each l As String In ty
+        For Each l As String In raw_url
 
             ' Only links containing "http" are kept; others leave a Nothing gap, so indexes stay
             ' aligned with video_t_q.
@@ -545,11 +540,11 @@ last:
         If IsNothing(R_block) Then
             Return Nothing 'Failed to open file.....skipping entire block
         End If
-        Dim xy As Integer = 0
+        Dim ctr As Integer = 0
 
 
-        Dim vid_type(20) As String
-        Dim vid_quality(20) As String
+        Dim vid_type As String()
+        Dim vid_quality As String()
         Dim vid_metadata(20) As String
 
         Dim i As Integer = 0
@@ -560,29 +555,29 @@ last:
             Try
 
 
-                If vid_type(xy).Contains("webm") Then
-                    vid_type(xy) = "Webm"
+                If vid_type(ctr).Contains("webm") Then
+                    vid_type(ctr) = "Webm"
                     GoTo flg
                 End If
-                If vid_type(xy).Contains("flv") Then
-                    vid_type(xy) = "Flv"
+                If vid_type(ctr).Contains("flv") Then
+                    vid_type(ctr) = "Flv"
                     GoTo flg
                 End If
                 ' A type with both "mp4" and "3gp" must reach the 3gp test; unmatched types get "".
-                If vid_type(xy).Contains("mp4") And Not vid_type(xy).Contains("3gp") Then
-                    vid_type(xy) = "Mp4"
+                If vid_type(ctr).Contains("mp4") And Not vid_type(ctr).Contains("3gp") Then
+                    vid_type(ctr) = "Mp4"
                     GoTo flg
                 End If
-                If vid_type(xy).Contains("3gp") And vid_type(xy).Contains("mp4") Then
-                    vid_type(xy) = "3gp"
+                If vid_type(ctr).Contains("3gp") And vid_type(ctr).Contains("mp4") Then
+                    vid_type(ctr) = "3gp"
                     GoTo flg
                 End If
-                vid_type(xy) = ""
+                vid_type(ctr) = ""
             Catch ex As Exception
 
             End Try
 flg:
-            xy = xy + 1
+            ctr = ctr + 1
         Next
         ' Quality text is used as read, not mapped to heights.
         vid_quality = get_part(vqu_st, vqu_sp, VQC)

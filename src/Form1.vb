@@ -4,17 +4,15 @@ Imports System.IO
 
 Imports System.Threading
 
-Imports Microsoft.WindowsAPICodePack.Shell
-Imports Microsoft.WindowsAPICodePack.Shell.PropertySystem
 Imports Microsoft.WindowsAPICodePack.Taskbar
 
 Public Class Form1
 
-    Dim video_inf(2) As String 'variable that stores the video information- Url,title,description,thumbnail url
+    Dim video_inf(2) As String 'variable that stores the video information- title,description,thumbnail url
     Dim video_urls(20) As String 'variable that stores the url of the available video formats
     Dim video_tq(20) As String 'variable that stores the info about the available video formats
 
-    Dim page_result As String 'variable that stores the result of the processing of the youtube web page
+    Dim page_result As String 'variable that stores the path of the saved youtube web page, or "ERROR"
     Dim combo_index As Integer = 0
     Dim saveas As String = ""
 
@@ -75,7 +73,7 @@ Public Class Form1
 
         Dim proc As New urlProcess
         Dim proc2 As New processurl_v2
-        Dim updates As New changeinfo1(AddressOf update_info)
+        Dim updates As New changeinfo(AddressOf update_info)
         Dim reset_upd As New changeBack(AddressOf initial_control)
 
         ' page_result ends up holding the temp file path (or "ERROR"), and that path is what the
@@ -133,7 +131,6 @@ Public Class Form1
 
             pagehttreq.Abort()
             pagehttres.Close()
-            wr.Close()
 
         Catch ex As Exception
             savePath = "ERROR"
@@ -228,9 +225,7 @@ Public Class Form1
             save_to = My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Crude video downloads"
         End Try
 
-        Dim save_path As String = save_to + "\Video_crude " + numst + "." + ext
-
-        Return save_path
+        Return save_to + "\Video_crude " + numst + "." + ext
 
     End Function
 
@@ -331,7 +326,7 @@ Public Class Form1
         Do
 
             Try
-                read = dwnresponse.GetResponseStream.Read(bytebuff, 0, 4096)
+                read = dwnresponse.GetResponseStream.Read(bytebuff, 0, bytebuff.Length)
                 ' Stops at end of stream or once the declared Content-Length has been written.
                 If read = 0 Or totalread = filesize Then
                     Exit Do
@@ -384,8 +379,6 @@ Public Class Form1
         ' Bytes to megabytes; e.g. 5,767,168 / 1,048,576 = 5.5.
         Dim dreadsize As Double = read / 1048576.0
         Dim dtotsize As Double = tot / 1048576.0
-        Dim strreadsize As String
-        Dim strtotsize As String
 
         ' The first progress update switches from the marquee shown while connecting to a real
         ' bar.
@@ -401,9 +394,7 @@ Public Class Form1
 
         Me.Text = "Crude video downloader-" + per + "% complete"
         ' Both sizes are shown with one decimal; e.g. 12.345 gives "12.3".
-        strreadsize = dreadsize.ToString("F1")
-        strtotsize = dtotsize.ToString("F1")
-        Label5.Text = per + "% (" + strreadsize + " MB) of " + strtotsize + " MB"
+        Label5.Text = per + "% (" + dreadsize.ToString("F1") + " MB) of " + dtotsize.ToString("F1") + " MB"
 
     End Sub
 
@@ -498,7 +489,7 @@ Public Class Form1
 
     End Sub
 
-    Public Delegate Sub changeinfo1()
+    Public Delegate Sub changeinfo()
     Public Delegate Sub changeBack()
 
     Private Sub initial_control()

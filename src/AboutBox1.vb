@@ -68,13 +68,13 @@ Public NotInheritable Class AboutBox1
         Dim invoker As New updtinfo(AddressOf change_label)
         Dim MyWebResponse As HttpWebResponse
         Dim MyStreamReader As StreamReader
-        Dim mywebrequest2 As HttpWebRequest
+        Dim MyWebRequest As HttpWebRequest
         Try
             'Creating an HttpWebrequest
-            mywebrequest2 = DirectCast(WebRequest.Create("http://update.example/version.txt"), HttpWebRequest)
+            MyWebRequest = DirectCast(WebRequest.Create("http://update.example/version.txt"), HttpWebRequest)
             'Getting the Webrespone
 
-            MyWebResponse = DirectCast(mywebrequest2.GetResponse(), HttpWebResponse)
+            MyWebResponse = DirectCast(MyWebRequest.GetResponse(), HttpWebResponse)
             'Getting the Webresponse into a Datastream
             MyStreamReader = New StreamReader(MyWebResponse.GetResponseStream())
             While count < 4
@@ -98,7 +98,7 @@ Public NotInheritable Class AboutBox1
         Try
             MyWebResponse.Close()
             MyStreamReader.Close()
-            mywebrequest2.Abort()
+            MyWebRequest.Abort()
         Catch ex As Exception
 
         End Try

@@ -5,20 +5,20 @@ Public Class httreq
     ''' </summary>
     Function load_page(ByVal page_url As String) As String
 
-        Dim MyHttpWebRequest2 As System.Net.HttpWebRequest
-        Dim MyHttpWebResponse2 As System.Net.HttpWebResponse
+        Dim MyHttpWebRequest As System.Net.HttpWebRequest
+        Dim MyHttpWebResponse As System.Net.HttpWebResponse
         Dim tmp_path As String = Application.StartupPath & "\temp.txt"
         Try
             Dim page_source As String
-            MyHttpWebRequest2 = CType(
+            MyHttpWebRequest = CType(
             System.Net.WebRequest.Create(page_url),
             System.Net.HttpWebRequest)
-            MyHttpWebResponse2 = CType(
-            MyHttpWebRequest2.GetResponse(),
+            MyHttpWebResponse = CType(
+            MyHttpWebRequest.GetResponse(),
             System.Net.HttpWebResponse)
 
             'load response content to string value
-            Using sr As System.IO.StreamReader = New System.IO.StreamReader(MyHttpWebResponse2.GetResponseStream())
+            Using sr As System.IO.StreamReader = New System.IO.StreamReader(MyHttpWebResponse.GetResponseStream())
                 page_source = sr.ReadToEnd()
             End Using
 
@@ -29,8 +29,8 @@ Public Class httreq
             End Using
 
             ' Release resources of response object.
-            MyHttpWebRequest2.Abort()
-            MyHttpWebResponse2.Close()
+            MyHttpWebRequest.Abort()
+            MyHttpWebResponse.Close()
 
         Catch ex As Exception
             tmp_path = "ERROR"

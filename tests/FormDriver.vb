@@ -16,10 +16,15 @@ Friend Module FormDriver
         Return True
     End Function
 
-    Friend Sub Fetch(ByVal form As Form1, ByVal address As String)
+    ''' <summary>Shows the form, types the address and presses the fetch button.</summary>
+    Friend Sub StartFetch(ByVal form As Form1, ByVal address As String)
         form.Show()
         form.TextBox1.Text = address
         form.Button1.PerformClick()
+    End Sub
+
+    Friend Sub Fetch(ByVal form As Form1, ByVal address As String)
+        StartFetch(form, address)
         Assert.True(Pump(Function() form.ComboBox1.Enabled))
     End Sub
 

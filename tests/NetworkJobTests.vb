@@ -30,9 +30,7 @@ Public Class NetworkJobTests
     <Fact>
     Public Sub AnAddressThatIsNoWatchPageIsRefused()
         Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
-            form.Show()
-            form.TextBox1.Text = "http://example.com/video"
-            form.Button1.PerformClick()
+            StartFetch(form, "http://example.com/video")
 
             Assert.Equal({"Invalid Url!"}, boxes.Texts)
             Assert.Equal(Color.Pink, form.TextBox1.BackColor)
@@ -43,9 +41,7 @@ Public Class NetworkJobTests
     <Fact>
     Public Sub ASecureWatchPageAddressIsAccepted()
         Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
-            form.Show()
-            form.TextBox1.Text = "https://www.youtube.com/watch?v=clip"
-            form.Button1.PerformClick()
+            StartFetch(form, "https://www.youtube.com/watch?v=clip")
 
             Assert.False(form.Button1.Enabled)
             Assert.True(Pump(Function() form.Button1.Enabled))
@@ -57,9 +53,7 @@ Public Class NetworkJobTests
     Public Sub FetchOfAVideoWithoutFormatsSaysItFailedAndResets()
         AddVideo(site, "noformats", "No formats", "Unavailable.")
         Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
-            form.Show()
-            form.TextBox1.Text = "www.youtube.com/watch?v=noformats"
-            form.Button1.PerformClick()
+            StartFetch(form, "www.youtube.com/watch?v=noformats")
 
             Assert.True(Pump(Function() boxes.Texts.Any() AndAlso Not form.ComboBox1.Enabled))
             Assert.Equal({"Fetching video info failed/cancelled by user!"}, boxes.Texts)
@@ -71,9 +65,7 @@ Public Class NetworkJobTests
     <Fact>
     Public Sub CancelFetchingStopsBeforeThePageArrives()
         Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
-            form.Show()
-            form.TextBox1.Text = "http://www.youtube.com/watch?v=clip"
-            form.Button1.PerformClick()
+            StartFetch(form, "http://www.youtube.com/watch?v=clip")
             Dim underway As Date = Date.Now.AddSeconds(0.5)
             Pump(Function() Date.Now > underway)
             form.Button6.PerformClick()
@@ -87,8 +79,7 @@ Public Class NetworkJobTests
 
     <Fact>
     Public Sub DownloadWritesTheStreamToTheOutputFolderWithProgress()
-        Dim folder As String = Path.Combine(site, "downloads " & Guid.NewGuid().ToString("N"))
-        File.WriteAllText(config, folder)
+        Dim folder As String = NewOutputFolderInConfig()
         Try
             Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.OK)
                 Fetch(form, "http://www.youtube.com/watch?v=clip")
@@ -113,8 +104,7 @@ Public Class NetworkJobTests
 
     <Fact>
     Public Sub DownloadWithoutDeclaredSizeCompletes()
-        Dim folder As String = Path.Combine(site, "downloads " & Guid.NewGuid().ToString("N"))
-        File.WriteAllText(config, folder)
+        Dim folder As String = NewOutputFolderInConfig()
         Dim video As Byte() = File.ReadAllBytes(Path.Combine(site, "clip", "small.3gp"))
         Dim standIn As IWebProxy = WebRequest.DefaultWebProxy
         Try
@@ -160,8 +150,7 @@ Public Class NetworkJobTests
 
     <Fact>
     Public Sub CancelDownloadDeletesThePartialFile()
-        Dim folder As String = Path.Combine(site, "downloads " & Guid.NewGuid().ToString("N"))
-        File.WriteAllText(config, folder)
+        Dim folder As String = NewOutputFolderInConfig()
         Try
             Using form As New Form1, boxes As New MessageBoxAnswerer(DialogResult.Yes)
                 Fetch(form, "http://www.youtube.com/watch?v=clip")
@@ -189,6 +178,13 @@ Public Class NetworkJobTests
             Assert.Equal({"Video download link was copied to clipboard!"}, boxes.Texts)
         End Using
     End Sub
+
+    ''' <summary>Writes a new output folder, below the site's, into config.txt and returns it.</summary>
+    Private Function NewOutputFolderInConfig() As String
+        Dim folder As String = Path.Combine(site, "downloads " & Guid.NewGuid().ToString("N"))
+        File.WriteAllText(config, folder)
+        Return folder
+    End Function
 
     ''' <summary>A proxy that answers one request with the body and no Content-Length, then closes.</summary>
     Private Shared Function ProxyAnsweringWithoutLength(ByVal body As Byte()) As WebProxy
